@@ -1,4 +1,4 @@
-using Kamu.Object;
+using static Kamu.Object;
 using System;
 using System.Collections.Generic;
 using System.Data;
