@@ -10,8 +10,8 @@ Imports SharpMap.Data
 Imports SharpMap.Data.Providers
 Imports SharpMap.Styles
 Imports SharpMap.Rendering.Thematics
-Imports GeoAPI
-Imports GeoAPI.CoordinateSystems
+' GeoAPI's coordinate-system types are served by ProjNET 2 under ProjNet.CoordinateSystems.
+Imports GeoAPI = ProjNet
 Imports ProjNet
 Imports ProjNet.CoordinateSystems
 Imports ProjNet.CoordinateSystems.Transformations
@@ -118,7 +118,7 @@ Public Class MapLib
     ''' Builds the spherical Mercator system used for display. Every call returns a new instance,
     ''' and each layer calls it twice.
     ''' </summary>
-    Public Function GetEPSG900913(csFact As ProjNet.CoordinateSystems.CoordinateSystemFactory) As GeoAPI.CoordinateSystems.IProjectedCoordinateSystem
+    Public Function GetEPSG900913(csFact As ProjNet.CoordinateSystems.CoordinateSystemFactory) As GeoAPI.CoordinateSystems.ProjectedCoordinateSystem
         Dim parameters As New List(Of GeoAPI.CoordinateSystems.ProjectionParameter)
         parameters.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("semi_major", 6378137))
         ' Semi-minor equals semi-major, so the projection treats the earth as a sphere of radius
@@ -132,13 +132,13 @@ Public Class MapLib
 
         Dim mercProj As GeoAPI.CoordinateSystems.IProjection = csFact.CreateProjection("Google Mercator", "mercator_1sp", parameters)
 
-        Dim geoCs As GeoAPI.CoordinateSystems.IGeographicCoordinateSystem = csFact.CreateGeographicCoordinateSystem("WGS 84",
+        Dim geoCs As GeoAPI.CoordinateSystems.GeographicCoordinateSystem = csFact.CreateGeographicCoordinateSystem("WGS 84",
                                                                                                                     ProjNet.CoordinateSystems.AngularUnit.Degrees,
                                                                                                                     ProjNet.CoordinateSystems.HorizontalDatum.WGS84,
                                                                                                                     ProjNet.CoordinateSystems.PrimeMeridian.Greenwich,
                                                                                                                     New GeoAPI.CoordinateSystems.AxisInfo("north", GeoAPI.CoordinateSystems.AxisOrientationEnum.North),
                                                                                                                     New GeoAPI.CoordinateSystems.AxisInfo("east", GeoAPI.CoordinateSystems.AxisOrientationEnum.East))
-        Dim projectedCs As GeoAPI.CoordinateSystems.IProjectedCoordinateSystem = csFact.CreateProjectedCoordinateSystem("Google Mercator",
+        Dim projectedCs As GeoAPI.CoordinateSystems.ProjectedCoordinateSystem = csFact.CreateProjectedCoordinateSystem("Google Mercator",
                                                                                                                         geoCs, mercProj, ProjNet.CoordinateSystems.LinearUnit.Metre,
                                                                                                                         New GeoAPI.CoordinateSystems.AxisInfo("East", GeoAPI.CoordinateSystems.AxisOrientationEnum.East),
                                                                                                                         New GeoAPI.CoordinateSystems.AxisInfo("North", GeoAPI.CoordinateSystems.AxisOrientationEnum.North))
@@ -173,7 +173,7 @@ Public Class MapLib
         Dim oProjection As GeoAPI.CoordinateSystems.IProjection = oFactory.CreateProjection("Transverse Mercator", "TransverseMercator", oParams)
 
         ' Create projection coordinate system
-        Dim oUTM As ProjNet.CoordinateSystems.ProjectedCoordinateSystem = CType(oFactory.CreateProjectedCoordinateSystem("WGS 84 / UTM zone " + utmZone.ToString() + "N", CType(oGeogCS, GeoAPI.CoordinateSystems.IGeographicCoordinateSystem), oProjection, ProjNet.CoordinateSystems.LinearUnit.Metre, New GeoAPI.CoordinateSystems.AxisInfo("East", GeoAPI.CoordinateSystems.AxisOrientationEnum.East), New GeoAPI.CoordinateSystems.AxisInfo("North", GeoAPI.CoordinateSystems.AxisOrientationEnum.North)), ProjNet.CoordinateSystems.ProjectedCoordinateSystem)
+        Dim oUTM As ProjNet.CoordinateSystems.ProjectedCoordinateSystem = CType(oFactory.CreateProjectedCoordinateSystem("WGS 84 / UTM zone " + utmZone.ToString() + "N", CType(oGeogCS, GeoAPI.CoordinateSystems.GeographicCoordinateSystem), oProjection, ProjNet.CoordinateSystems.LinearUnit.Metre, New GeoAPI.CoordinateSystems.AxisInfo("East", GeoAPI.CoordinateSystems.AxisOrientationEnum.East), New GeoAPI.CoordinateSystems.AxisInfo("North", GeoAPI.CoordinateSystems.AxisOrientationEnum.North)), ProjNet.CoordinateSystems.ProjectedCoordinateSystem)
 
         Return oUTM
     End Function
