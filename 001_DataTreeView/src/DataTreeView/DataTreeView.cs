@@ -320,11 +320,12 @@ namespace DataTreeView
                             }
                             else
                             {
-                                // The same neighbourhood name under a different district still
-                                // needs its own node.
+                                // The same neighbourhood name under a different district, or
+                                // under a same-named district of another province, still needs
+                                // its own node.
                                 if ((mahalle == oldMahalle) && (ilce != null))
                                 {
-                                    if (ilce != oldIlce)
+                                    if (ilce != oldIlce || il != oldIl)
                                     {
                                         TreeNode ndvMahalle = ndIlce.Nodes.Add(System.Guid.NewGuid().ToString(), mahalle, 1, 1);
                                         ndvMahalle.Tag = NodeType.Mahalle.ToString();
