@@ -170,7 +170,7 @@ Public Class MapLib
         oParams.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("scale_factor", 0.9996))
         oParams.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("false_easting", 500000))
         oParams.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("false_northing", 0))
-        Dim oProjection As GeoAPI.CoordinateSystems.IProjection = oFactory.CreateProjection("Transverse Mercator", "TransverseMercator", oParams)
+        Dim oProjection As GeoAPI.CoordinateSystems.IProjection = oFactory.CreateProjection("Transverse Mercator", "Transverse_Mercator", oParams)
 
         ' Create projection coordinate system
         Dim oUTM As ProjNet.CoordinateSystems.ProjectedCoordinateSystem = CType(oFactory.CreateProjectedCoordinateSystem("WGS 84 / UTM zone " + utmZone.ToString() + "N", CType(oGeogCS, GeoAPI.CoordinateSystems.GeographicCoordinateSystem), oProjection, ProjNet.CoordinateSystems.LinearUnit.Metre, New GeoAPI.CoordinateSystems.AxisInfo("East", GeoAPI.CoordinateSystems.AxisOrientationEnum.East), New GeoAPI.CoordinateSystems.AxisInfo("North", GeoAPI.CoordinateSystems.AxisOrientationEnum.North)), ProjNet.CoordinateSystems.ProjectedCoordinateSystem)
@@ -184,7 +184,7 @@ Public Class MapLib
 
     Private Sub InitializeMapBing(ByVal _Map As Map, ByVal mt As BruTile.Web.BingMapType)
         Dim ts As ITileSource = New BruTile.Web.BingTileSource(BingRequest.UrlBingStaging, String.Empty, mt)
-        Dim layBing As TileLayer = New TileLayer(ts, "TileLayer - Bing " + Convert.ToString(mt))
+        Dim layBing As TileLayer = New TileLayer(ts, "TileLayer - Bing " + mt.ToString())
         _Map.BackgroundLayer.Add(layBing)
     End Sub
     Private Sub InitializeMapGoogle(ByVal _Map As Map, ByVal mt As BruTile.Web.GoogleMapType)
@@ -195,14 +195,14 @@ Public Class MapLib
         ' it. mt is reset so the second layer's name reads as labels.
         If mt = GoogleMapType.GoogleHybrid Then
             ts = New BruTile.Web.GoogleTileSource(New BruTile.Web.GoogleRequest(BruTile.Web.GoogleMapType.GoogleSatellite))
-            layTile = New SharpMap.Layers.TileLayer(ts, "TileLayer - " + Convert.ToString(GoogleMapType.GoogleSatellite))
+            layTile = New SharpMap.Layers.TileLayer(ts, "TileLayer - " + GoogleMapType.GoogleSatellite.ToString())
             _Map.Layers.Add(layTile)
             ts = New BruTile.Web.GoogleTileSource(New BruTile.Web.GoogleRequest(BruTile.Web.GoogleMapType.GoogleLabels))
             mt = BruTile.Web.GoogleMapType.GoogleLabels
         Else
             ts = New BruTile.Web.GoogleTileSource(New BruTile.Web.GoogleRequest(mt))
         End If
-        layTile = New SharpMap.Layers.TileLayer(ts, "TileLayer - " + Convert.ToString(mt))
+        layTile = New SharpMap.Layers.TileLayer(ts, "TileLayer - " + mt.ToString())
         ' Google tiles go into Map.Layers, not BackgroundLayer as the OSM and Bing tiles do, so
         ' they take part in the normal layer order.
         _Map.Layers.Add(layTile)
