@@ -13,4 +13,6 @@ as_db "$pgbin/pg_ctl" -D "$dir/data" -l "$dir/log" -o "-h 127.0.0.1 -p $port -k 
 trap 'as_db "$pgbin/pg_ctl" -D "$dir/data" -m fast stop >/dev/null; rm -rf "$dir"' EXIT
 export KAMU_TEST_PG="Host=127.0.0.1;Port=$port;Username=postgres;Database=postgres"
 export VSTEST_CONNECTION_TIMEOUT=${VSTEST_CONNECTION_TIMEOUT:-600}
-xvfb-run -a dotnet test Kamu.sln "$@"
+# The test hosts get a home of their own, so the settings the tests write leave the user's alone.
+mkdir "$dir/home"
+xvfb-run -a dotnet test Kamu.sln -e HOME="$dir/home" "$@"
