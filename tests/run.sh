@@ -14,5 +14,6 @@ trap 'as_db "$pgbin/pg_ctl" -D "$dir/data" -m fast stop >/dev/null; rm -rf "$dir
 export KAMU_TEST_PG="Host=127.0.0.1;Port=$port;Username=postgres;Database=postgres"
 export VSTEST_CONNECTION_TIMEOUT=${VSTEST_CONNECTION_TIMEOUT:-600}
 # The test hosts get a home of their own, so the settings the tests write leave the user's alone.
+# -noreset keeps the X server up when one test host leaves while another is connecting.
 mkdir "$dir/home"
-xvfb-run -a dotnet test Kamu.sln -e HOME="$dir/home" "$@"
+xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" dotnet test Kamu.sln -e HOME="$dir/home" "$@"
