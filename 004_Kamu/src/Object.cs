@@ -757,7 +757,7 @@ namespace Kamu
                 if (!SadeceTC)
                 {
                     // The three names are compared with the current culture's rules.
-                    if (Sorgu.Adi.Equals(Adi, StringComparison.CurrentCulture) && Sorgu.Soyadi.Equals(Soyadi, StringComparison.CurrentCulture) && Sorgu.Baba.Equals(Baba, StringComparison.CurrentCulture)) { oResult = true; }
+                    if (string.Equals(Sorgu.Adi, Adi, StringComparison.CurrentCulture) && string.Equals(Sorgu.Soyadi, Soyadi, StringComparison.CurrentCulture) && string.Equals(Sorgu.Baba, Baba, StringComparison.CurrentCulture)) { oResult = true; }
                 }
 
                 return oResult;

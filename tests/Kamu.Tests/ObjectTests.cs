@@ -52,6 +52,9 @@ namespace Kamu.Tests
             Assert.False(kisi.Equals(new Kisi("Ali", "Kaya", "Veli") { ID = 8, TCKimlikNo = 1 }, true));
             Assert.True(kisi.Equals(new Kisi("Ali", "Kaya", "Veli") { ID = 8, TCKimlikNo = 1 }, false));
             Assert.False(kisi.Equals(new Kisi("Ali", "Kaya", "Hasan"), false));
+            // A father's name left null is a name like any other: it matches only another null.
+            Assert.True(new Kisi("Ali Kaya").Equals(new Kisi("Ali Kaya"), false));
+            Assert.False(kisi.Equals(new Kisi("Ali", "Kaya"), false));
         }
 
         [Fact]
