@@ -186,31 +186,31 @@ namespace KamuDatabase
                 }
             }
 
-            // The loop adds a parcel only when a new key appears, so the last group is completed
-            // here. With an empty table this still adds one Parsel that has no rows read into it.
-            MyParsel.Kamulastirilan = KamuList;
-            MalikList = KisiList(MyParsel.GlobalID, MalikDataTable);
-            MyParsel.Malikler = MalikList;
-            MyList.Add(MyParsel);
+            // The loop adds a parcel only when a new key appears, so the last group, if any, is
+            // completed here.
+            if (KamuList.Count > 0)
+            {
+                MyParsel.Kamulastirilan = KamuList;
+                MalikList = KisiList(MyParsel.GlobalID, MalikDataTable);
+                MyParsel.Malikler = MalikList;
+                MyList.Add(MyParsel);
+            }
             return MyList;
         }
 
         /// <summary>
-        /// Returns exactly one Parsel. Each row overwrites the same object, so only the last row's
-        /// values remain, and an empty table gives a list with one blank Parsel.
+        /// Returns one Parsel for each row; an empty table gives an empty list.
         /// </summary>
         internal List<Parsel> ParselList(DataTable _DataTable)
         {
             List<Parsel> MyList = new List<Parsel>();
-            Parsel MyParsel = new Parsel();
             using (DbDataReader reader = _DataTable.CreateDataReader())
             {
                 while (reader.Read())
                 {
-                    MyParsel = ParselOku(MyParsel, reader);
+                    MyList.Add(ParselOku(new Parsel(), reader));
                 }
             }
-            MyList.Add(MyParsel);
             return MyList;
         }
 

@@ -7,6 +7,7 @@ namespace KamuDatabase.Tests
     public class ListHelperTests : IClassFixture<TestDatabase>
     {
         private static readonly string AreasSql = Areas("parsel");
+        private static readonly string NoAreasSql = Areas("(SELECT * FROM parsel WHERE false)");
         private const string OwnersSql = "SELECT k.*, h.* FROM hisse h JOIN kisi k ON k.globalid = h.kisi_globalid ORDER BY k.id";
 
         private static string Areas(string parselTable) =>
@@ -79,21 +80,24 @@ namespace KamuDatabase.Tests
         }
 
         [Fact]
-        public void GetParselListIsEmptyWhenAParcelNumberIsNotNumericOrTheQueryFails()
+        public void GetParselListIsEmptyWithoutParcelsOrWhenAParcelNumberIsNotNumericOrTheQueryFails()
         {
+            Assert.Empty(lists.GetParselList(NoAreasSql, OwnersSql));
             db.Execute("CREATE TABLE parsel_harf AS SELECT * FROM parsel; UPDATE parsel_harf SET parsel = 'A' WHERE id = 3");
             Assert.Empty(lists.GetParselList(Areas("parsel_harf"), OwnersSql));
             Assert.Empty(lists.GetParselList("SELECT * FROM yok", OwnersSql));
         }
 
         [Fact]
-        public void GetParselListOfOneQueryKeepsTheLastRow()
+        public void GetParselListOfOneQueryGivesAParcelForEachRow()
         {
-            var parsel = Assert.Single(lists.GetParselList(AreasSql));
+            var parseller = lists.GetParselList(AreasSql);
 
-            Assert.Equal("{22222222-0000-0000-0000-000000000009}", parsel.GlobalID);
-            Assert.Equal("Yenice", parsel.Mahalle);
-            Assert.Equal(100, parsel.TapuAlani);
+            Assert.Equal(new[] { "10", "10", "2", "1" }, parseller.Select(p => p.ParselNo));
+            Assert.Equal("{22222222-0000-0000-0000-000000000009}", parseller[3].GlobalID);
+            Assert.Equal("Yenice", parseller[3].Mahalle);
+            Assert.Equal(new double[] { 500, 500, 300, 100 }, parseller.Select(p => p.TapuAlani));
+            Assert.Empty(lists.GetParselList(NoAreasSql));
         }
 
         [Fact]
