@@ -270,18 +270,21 @@ namespace DataTreeView.Tests
         }
 
         [Fact]
-        public void FailuresShowAMessageCaptionedHata()
+        public void FailuresShowAMessageCaptionedHataAndEndTheUpdate()
         {
             CloseMessageBoxes();
 
             tree.FillTree(Table("AD,IL,ILCE,MAHALLE", new object[] { "A", "Ankara", "Polatlı", "Yenice" }));
             TreeNode mahalle = Mahalle();
+            // A tree left in its update lays out no node, so none is visible.
+            Assert.True(tree.Nodes[0].IsVisible);
             tree.SelectedNode = mahalle;
             tree.ShowParcels(mahalle, Table("ADA,PARSEL", new object[] { "1", "1" }));
 
             Assert.Equal(new[] { "Hata", "Hata" }, captions);
             tree.ShowParcels(mahalle, Table("GLOBALID,ADA,PARSEL,ISTIMLAK_DISI,EDINIM_DURUMU,MALIK_TIPI", new object[] { "p5", "3", "5", "False", "0", "1" }));
             Assert.Equal("5", mahalle.Nodes[0].Nodes[0].Text);
+            Assert.True(mahalle.Nodes[0].IsVisible);
         }
     }
 }

@@ -230,8 +230,8 @@ namespace DataTreeView
         {
             try
             {
-                // BeginUpdate stops repainting while the tree is rebuilt. An exception below skips
-                // EndUpdate.
+                // BeginUpdate stops repainting while the tree is rebuilt. An exception below ends
+                // the update in the catch.
                 this.treeView1.BeginUpdate();
                 this.treeView1.Nodes.Clear();
                 TreeNode ndProje = new TreeNode();
@@ -355,6 +355,7 @@ namespace DataTreeView
             }
             catch (Exception ex)
             {
+                this.treeView1.EndUpdate();
                 MessageBox.Show(ex.Message, Kamu.Properties.Resources.Hata, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
 
@@ -468,6 +469,7 @@ namespace DataTreeView
             }
             catch (Exception ex)
             {
+                treeView1.EndUpdate();
                 MessageBox.Show(ex.Message, Kamu.Properties.Resources.Hata, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
         }
