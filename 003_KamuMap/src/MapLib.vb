@@ -105,12 +105,13 @@ Public Class MapLib
     Public Function DMS(Degree As Double) As String
         Dim Derece, Dakika As Integer
         Dim Saniye As Double
-        ' Int rounds down, so the whole degrees, minutes and seconds are split from one value. For
-        ' example, 41.2575 gives 41, then 0.2575 * 60 = 15.45 gives 15', and 0.45 * 60 = 27 gives
-        ' 27.0000".
-        Derece = Int(Degree)
-        Dakika = Int((Degree - Derece) * 60)
-        Saniye = ((Degree - Derece) * 60 - Dakika) * 60
+        ' The value is rounded once to the 0.0001" shown, then Int rounds down to split the whole
+        ' degrees and minutes from it. For example, 41.2575 is 148527" = 41° 927" = 41° 15' 27", and
+        ' 41.3 is 41° 18' 00" rather than 41° 17' 60".
+        Saniye = Math.Round(Degree * 3600, 4)
+        Derece = Int(Saniye / 3600)
+        Dakika = Int((Saniye - Derece * 3600) / 60)
+        Saniye = Saniye - Derece * 3600 - Dakika * 60
 
         Return Derece.ToString + "° " + Dakika.ToString("00") + "'" + Saniye.ToString("00.0000") + """".ToString
     End Function

@@ -40,6 +40,9 @@ Public Class MapLibTests
 
         Assert.Equal("41° 15'27" & sep & "0000""", MapLib.DMS(41.2575))
         Assert.Equal("0° 07'24" & sep & "4444""", MapLib.DMS(0.123456789))
+        ' Whole minutes carry over rather than showing 60 seconds.
+        Assert.Equal("41° 18'00" & sep & "0000""", MapLib.DMS(41.3))
+        Assert.Equal("36° 48'00" & sep & "0000""", MapLib.DMS(36.8))
     End Sub
 
     <Fact>
