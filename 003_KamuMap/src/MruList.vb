@@ -66,8 +66,7 @@ Public Class MruList
             For i = 1 To m_FileNames.Count
                 Dim mnu As New ToolStripMenuItem
                 mnu.Name = m_FileNames.Item(i).ToString
-                ' MruItem_Click strips exactly three characters, so this prefix only fits
-                ' single-digit positions.
+                ' MruItem_Click strips this prefix up to and including its space.
                 mnu.Text = "&" & i & " " & m_FileNames.Item(i).ToString
                 AddHandler mnu.Click, AddressOf MruItem_Click
                 file_menu.DropDownItems.Add(mnu)
@@ -99,8 +98,8 @@ Public Class MruList
     ' The user clicked an MRU item.
     Private Sub MruItem_Click(ByVal sender As Object, ByVal e As EventArgs)
         ' Get the filename.
-        ' Remove the numeric prefix.
-        Dim file_name As String = CType(sender, ToolStripMenuItem).Text.Remove(0, 3)
+        ' Remove the numeric prefix up to and including its space.
+        Dim file_name As String = CType(sender, ToolStripMenuItem).Text.Split({" "c}, 2)(1)
 
         ' Raise an event to tell the appliation to open the file.
         RaiseEvent OpenFile(file_name)

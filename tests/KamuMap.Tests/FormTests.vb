@@ -40,6 +40,26 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub MruListOpensEntriesPastTheNinth()
+        Try
+            DeleteSetting(Application)
+        Catch ex As ArgumentException
+        End Try
+        Dim file As New ToolStripMenuItem("Dosya")
+        Dim mru As New MruList(file, Application, "MRU", 10)
+        Dim opened As New List(Of String)
+        AddHandler mru.OpenFile, Sub(name) opened.Add(name)
+        For i As Integer = 10 To 1 Step -1
+            mru.Add(Application, "MRU", file, "/p/d" & i & ".kmp", 10)
+        Next
+
+        file.DropDownItems("/p/d10.kmp").PerformClick()
+        file.DropDownItems("/p/d1.kmp").PerformClick()
+        Assert.Equal({"/p/d10.kmp", "/p/d1.kmp"}, opened)
+        DeleteSetting(Application)
+    End Sub
+
+    <Fact>
     Public Sub SplashScreenShowsTheAssemblyInformation()
         Using splash As New SplashScreen1
             splash.Show()
