@@ -110,8 +110,9 @@ Public Class MapLib
         ' 41.3 is 41° 18' 00" rather than 41° 17' 60".
         Saniye = Math.Round(Degree * 3600, 4)
         Derece = Int(Saniye / 3600)
-        Dakika = Int((Saniye - Derece * 3600) / 60)
-        Saniye = Saniye - Derece * 3600 - Dakika * 60
+        Saniye -= Derece * 3600
+        Dakika = Int(Saniye / 60)
+        Saniye -= Dakika * 60
 
         Return Derece.ToString + "° " + Dakika.ToString("00") + "'" + Saniye.ToString("00.0000") + """".ToString
     End Function
