@@ -973,6 +973,7 @@ namespace Kamu
                     }
                     else
                     {
+                        toplamMulkiyetAlan = 0;
                         if (Kamulastirilan[0].Turu == 1)
                         {
                             toplamMulkiyetAlan = Kamulastirilan[0].Alan;
@@ -1013,6 +1014,7 @@ namespace Kamu
                     }
                     else
                     {
+                        toplamMulkiyetBedel = 0;
                         if (Kamulastirilan[0].Turu == 1)
                         {
                             toplamMulkiyetBedel = Kamulastirilan[0].Alan * Kamulastirilan[0].Bedel;
@@ -1052,6 +1054,7 @@ namespace Kamu
                     }
                     else
                     {
+                        toplamIrtifakAlan = 0;
                         if (Kamulastirilan[0].Turu == 2)
                         {
                             toplamIrtifakAlan = Kamulastirilan[0].Alan;
@@ -1091,6 +1094,7 @@ namespace Kamu
                     }
                     else
                     {
+                        toplamIrtifakBedel = 0;
                         if (Kamulastirilan[0].Turu == 2)
                         {
                             toplamIrtifakBedel = Kamulastirilan[0].Alan * Kamulastirilan[0].Bedel;
@@ -1130,6 +1134,7 @@ namespace Kamu
                     }
                     else
                     {
+                        toplamGeciciIrtifakAlan = 0;
                         if (Kamulastirilan[0].Turu == 3)
                         {
                             toplamGeciciIrtifakAlan = Kamulastirilan[0].Alan;
@@ -1170,6 +1175,7 @@ namespace Kamu
                     }
                     else
                     {
+                        toplamGeciciIrtifakBedel = 0;
                         if (Kamulastirilan[0].Turu == 3)
                         {
                             toplamGeciciIrtifakBedel = Kamulastirilan[0].Alan * Kamulastirilan[0].Bedel;

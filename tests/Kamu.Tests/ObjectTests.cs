@@ -79,6 +79,10 @@ namespace Kamu.Tests
             Assert.Equal(200, parsel.ToplamIrtifakBedel());
             Assert.Equal(3, parsel.ToplamGeciciIrtifakAlan());
             Assert.Equal(12, parsel.ToplamGeciciIrtifakBedel());
+
+            // A single portion of another kind gives 0, whatever the calls above found.
+            parsel.Kamulastirilan = new List<Kamulastirma> { new Kamulastirma { Turu = 4, Alan = 1, Bedel = 1 } };
+            Assert.Equal(new double[6], new[] { parsel.ToplamMulkiyetAlan(), parsel.ToplamMulkiyetBedel(), parsel.ToplamIrtifakAlan(), parsel.ToplamIrtifakBedel(), parsel.ToplamGeciciIrtifakAlan(), parsel.ToplamGeciciIrtifakBedel() });
         }
 
         [Fact]
