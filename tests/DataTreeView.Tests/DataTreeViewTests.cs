@@ -140,6 +140,16 @@ namespace DataTreeView.Tests
 
             tree.ShowParcels(mahalle, Table("GLOBALID,ADA,PARSEL,ISTIMLAK_DISI,EDINIM_DURUMU,MALIK_TIPI", new object[] { "p5", "3", "5", "False", "0", "1" }));
             Assert.Equal(2, mahalle.Nodes.Count);
+
+            // A block or parcel number that is not a whole number comes before the numbered ones.
+            mahalle = Mahalle();
+            tree.SelectedNode = mahalle;
+            tree.ShowParcels(mahalle, Table("GLOBALID,ADA,PARSEL,ISTIMLAK_DISI,EDINIM_DURUMU,MALIK_TIPI",
+                new object[] { "p8", "2", "8", "False", "0", "1" },
+                new object[] { "p7", "2", "7/1", "False", "0", "1" },
+                new object[] { "p9", "", "1", "False", "0", "1" }));
+            Assert.Equal(new[] { "", "2" }, Texts(mahalle.Nodes));
+            Assert.Equal(new[] { "7/1", "8" }, Texts(mahalle.Nodes[1].Nodes));
         }
 
         [Fact]
@@ -239,7 +249,7 @@ namespace DataTreeView.Tests
             var raised = new List<string>();
             tree.NodeMouseClick += (s, e) => raised.Add("click " + e.Node.Text + " " + tree.SelectedNode.Text);
             tree.NodeMouseDoubleClick += (s, e) => raised.Add("double " + e.Node.Text + " " + e.Clicks);
-            tree.KeyDown += (s, e) => raised.Add("key " + e.KeyCode);
+            tree.KeyDown += (s, e) => raised.Add("key " + e.KeyData);
             tree.MouseDown += (s, e) => raised.Add("down " + e.Button + " " + e.X + "," + e.Y);
             tree.MouseUp += (s, e) => raised.Add("up " + e.Button);
             tree.AfterLabelEdit += (s, e) => raised.Add("label " + e.Node.Text + " " + e.Label);
@@ -252,21 +262,28 @@ namespace DataTreeView.Tests
             Raise("OnAfterLabelEdit", new NodeLabelEditEventArgs(parsel, "12"));
 
             // Mono's tree adds a click of its own after the mouse events, so only the forwarded ones are looked for.
-            Assert.Superset(new HashSet<string> { "click Yenice Yenice", "double 2 2", "key F2", "down Left -7,-8", "up Left", "label 2 12" }, new HashSet<string>(raised));
+            Assert.Superset(new HashSet<string> { "click Yenice Yenice", "double 2 2", "key F2, Shift", "down Left -7,-8", "up Left", "label 2 12" }, new HashSet<string>(raised));
         }
 
         [Fact]
-        public void StartLabelEditEditsTheSelectedNode()
+        public void StartLabelEditEditsTheSelectedNodeAndAHandlerMayCancelTheEdit()
         {
             TreeNode parsel = Parsel();
             parsel.TreeView.LabelEdit = true;
             tree.SelectedNode = parsel;
+            tree.AfterLabelEdit += (s, e) => e.CancelEdit = true;
 
             tree.StartLabelEdit();
             tree.Refresh();
 
             Assert.True(parsel.IsEditing);
             Assert.Same(tree.Nodes[0], parsel.TreeView.Nodes[0]);
+            foreach (Control box in parsel.TreeView.Controls)
+            {
+                box.Text = "99";
+            }
+            parsel.EndEdit(false);
+            Assert.Equal("2", parsel.Text);
         }
 
         [Fact]

@@ -72,14 +72,15 @@ namespace DataTreeView
         public event AfterLabelEditEventHandler AfterLabelEdit;
         private void TreeView1_AfterLabelEdit(object sender, NodeLabelEditEventArgs e)
         {
-            // The cancel flag is read but not passed on; the forwarded args carry only the node
-            // and the label.
+            // The forwarded args carry only the node and the label; a handler that cancels on
+            // them cancels the edit.
             _ = e.CancelEdit;
             // Label is null when the user leaves edit mode without changing the text.
             string label = e.Label;
 
             NodeLabelEditEventArgs evt = new NodeLabelEditEventArgs(e.Node, label);
             AfterLabelEdit?.Invoke(this, evt);
+            e.CancelEdit = evt.CancelEdit;
         }
 
         public delegate void AfterSelectEventHandler(object sender, TreeViewEventArgs e);
@@ -141,9 +142,9 @@ namespace DataTreeView
         public event KeyDownEventHandler KeyDown;
         private void TreeView1_KeyDown(object sender, KeyEventArgs e)
         {
-            // The key code is narrowed to 16 bits before being raised again.
+            // The key code is narrowed to 16 bits and raised again with its modifier keys.
             short keyCode = (short)e.KeyCode;
-            KeyDown?.Invoke(this, new KeyEventArgs((Keys)keyCode));
+            KeyDown?.Invoke(this, new KeyEventArgs((Keys)keyCode | e.Modifiers));
         }
 
         public delegate void MouseDownEventHandler(object Sender, MouseEventArgs e);
@@ -381,13 +382,18 @@ namespace DataTreeView
 
                         treeView1.BeginUpdate();
 
-                        // These computed integer columns give numeric ordering, e.g. 2 before 10,
-                        // where plain text order puts "10" before "2". Adding them twice to the
-                        // same table throws on the duplicate name.
-                        dtParsel?.Columns.Add(new DataColumn("PARSEL_NUMBER", typeof(int)) { Expression = "Convert((PARSEL), 'System.Int32')" });
-                        dtParsel?.Columns.Add(new DataColumn("ADA_NUMBER", typeof(int)) { Expression = "Convert((ADA), 'System.Int32')" });
-                        // The text columns come after their numeric forms, so values that do not
-                        // convert still have a stable order.
+                        // These integer columns give numeric ordering, e.g. 2 before 10, where
+                        // plain text order puts "10" before "2". Adding them twice to the same
+                        // table throws on the duplicate name.
+                        dtParsel?.Columns.Add(new DataColumn("PARSEL_NUMBER", typeof(int)));
+                        dtParsel?.Columns.Add(new DataColumn("ADA_NUMBER", typeof(int)));
+                        foreach (DataRow drNumber in dtParsel.Rows)
+                        {
+                            drNumber["PARSEL_NUMBER"] = int.TryParse(drNumber["PARSEL"].ToString(), out int parselNumber) ? (object)parselNumber : DBNull.Value;
+                            drNumber["ADA_NUMBER"] = int.TryParse(drNumber["ADA"].ToString(), out int adaNumber) ? (object)adaNumber : DBNull.Value;
+                        }
+                        // The text columns come after their numeric forms, so values that are not
+                        // whole numbers (null above) still have a stable order.
                         DataView dv = new DataView(dtParsel)
                         {
                             Sort = "ADA_NUMBER,ADA,PARSEL_NUMBER,PARSEL"
@@ -531,11 +537,11 @@ namespace DataTreeView
                     }
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
-                // Ends the update so a failure does not leave the tree frozen; no message is shown
-                // here.
+                // Ends the update so a failure does not leave the tree frozen.
                 treeView1.EndUpdate();
+                MessageBox.Show(ex.Message, Kamu.Properties.Resources.Hata, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
         }
         /// <summary>
