@@ -196,8 +196,8 @@ namespace KamuDatabase
         }
 
         /// <summary>
-        /// A failure in either query or in the sort returns an empty list, the same result as
-        /// having no parcels.
+        /// A failure in either query returns an empty list, the same result as having no
+        /// parcels.
         /// </summary>
         public List<Kamu.Object.Parsel> GetParselList(string SQLKamuParselDataTable, string SQLParselMalikDataTable)
         {
@@ -208,10 +208,15 @@ namespace KamuDatabase
                 DataTable dt = tHelper.GetDataTable(SQLKamuParselDataTable);
 
                 // ADA and PARSEL are sorted through these integer copies, so "9" comes before
-                // "10". Plain text order would put "10" first. A value that cannot be converted
-                // makes the add throw, and the method then returns an empty list.
-                dt.Columns.Add(new DataColumn("PARSEL_NUMBER", typeof(int)) { Expression = "Convert((PARSEL), 'System.Int32')" });
-                dt.Columns.Add(new DataColumn("ADA_NUMBER", typeof(int)) { Expression = "Convert((ADA), 'System.Int32')" });
+                // "10". Plain text order would put "10" first. A value that is not a whole number
+                // gets a null copy, so it comes first and is ordered by its text.
+                dt.Columns.Add(new DataColumn("PARSEL_NUMBER", typeof(int)));
+                dt.Columns.Add(new DataColumn("ADA_NUMBER", typeof(int)));
+                foreach (DataRow row in dt.Rows)
+                {
+                    row["PARSEL_NUMBER"] = int.TryParse(row["PARSEL"].ToString(), out int parsel) ? (object)parsel : DBNull.Value;
+                    row["ADA_NUMBER"] = int.TryParse(row["ADA"].ToString(), out int ada) ? (object)ada : DBNull.Value;
+                }
 
                 DataView dv = new DataView(dt);
                 // The original text columns follow each numeric key as a tie-breaker, so rows

@@ -84,9 +84,13 @@ namespace KamuDatabase
                     }
                 }
             }
-            // After the owner loop the last parcel gets its owners but is not added to MyList. It
-            // stays in MyFirstParsel and continues into the area pass.
+            // After the owner loop the last parcel gets its owners and is added too, so every
+            // parcel of the owner table is in MyList before the area pass.
             MyFirstParsel.Malikler = MalikList;
+            if (MalikList.Count > 0)
+            {
+                MyList.Add(MyFirstParsel);
+            }
 
             Kamulastirma MyKamulastirma = new Kamulastirma();
             List<Kamulastirma> KamuList = new List<Kamulastirma>();
@@ -105,32 +109,27 @@ namespace KamuDatabase
                     }
                     else
                     {
-                        // On the first area row KamuList is empty, so the owner-filled parcel held
-                        // over from the first pass is kept and receives this group's areas.
+                        // A key change closes the collected group on its parcel. On the first
+                        // area row KamuList is empty, so nothing is closed.
                         if (KamuList.Count > 0)
                         {
                             MyFirstParsel.Kamulastirilan = KamuList;
-                            MyList.Add(MyFirstParsel);
                             KamuList = new List<Kamulastirma>();
                             MyKamulastirma = new Kamulastirma();
-                            // Every later group gets a fresh Parsel, and nothing in this pass
-                            // reads parcel columns into it.
-                            MyFirstParsel = new Parsel();
                         }
+                        // Each group's areas go to the parcel of the owner pass with the same key.
+                        // A key that the owner table lacks has no parcel data, and is not listed.
+                        MyFirstParsel = MyList.Find(p => p.GlobalID == Kamu.ToGlobalIDString(reader["PARSEL.GLOBALID"])) ?? new Parsel();
                         MyKamulastirma = KamulastirmaOku(MyKamulastirma, reader);
                         KamuList.Add(MyKamulastirma);
                         MyKamulastirma = new Kamulastirma();
-                        // MyFirstParsel.GlobalID is not set in this pass. After the first group
-                        // its value stays as it was when the Parsel was created, so the comparison
-                        // on each row depends on that value.
-                        ParselGlobalID = MyFirstParsel.GlobalID;
+                        ParselGlobalID = Kamu.ToGlobalIDString(reader["PARSEL.GLOBALID"]);
                     }
                 }
             }
-            // The final group is attached and added here, because the loop adds a parcel only when
-            // the next key differs. An empty area table still adds the held-over parcel once.
+            // The final group is attached here, because the loop closes a group only when the next
+            // key differs.
             MyFirstParsel.Kamulastirilan = KamuList;
-            MyList.Add(MyFirstParsel);
             return MyList;
         }
 

@@ -77,14 +77,16 @@ namespace KamuDatabase.Tests
 
             Assert.Empty(parseller[2].Malikler);
             Assert.Equal(10, parseller[2].ToplamGeciciIrtifakAlan());
+
+            // A parcel number that is not a whole number comes first in its block.
+            db.Execute("CREATE TABLE parsel_harf AS SELECT * FROM parsel; UPDATE parsel_harf SET parsel = 'A' WHERE id = 2");
+            Assert.Equal(new[] { "2/A", "2/10", "10/1" }, lists.GetParselList(Areas("parsel_harf"), OwnersSql).Select(p => p.AdaNo + "/" + p.ParselNo));
         }
 
         [Fact]
-        public void GetParselListIsEmptyWithoutParcelsOrWhenAParcelNumberIsNotNumericOrTheQueryFails()
+        public void GetParselListIsEmptyWithoutParcelsOrWhenTheQueryFails()
         {
             Assert.Empty(lists.GetParselList(NoAreasSql, OwnersSql));
-            db.Execute("CREATE TABLE parsel_harf AS SELECT * FROM parsel; UPDATE parsel_harf SET parsel = 'A' WHERE id = 3");
-            Assert.Empty(lists.GetParselList(Areas("parsel_harf"), OwnersSql));
             Assert.Empty(lists.GetParselList("SELECT * FROM yok", OwnersSql));
         }
 
