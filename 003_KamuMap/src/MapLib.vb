@@ -255,14 +255,14 @@ Public Class MapLib
             myLayer.CoordinateTransformation = _CoordinateTransformationFactory.CreateFromCoordinateSystems(ProjNet.CoordinateSystems.GeographicCoordinateSystem.WGS84, GetEPSG900913(_CoordinateSystemFactory))
             myLayer.ReverseCoordinateTransformation = _CoordinateTransformationFactory.CreateFromCoordinateSystems(GetEPSG900913(_CoordinateSystemFactory), ProjNet.CoordinateSystems.GeographicCoordinateSystem.WGS84)
 
-            Using l As VectorLayer = myLayer
-                l.Style.Fill = _FillBrush
-                l.Style.EnableOutline = True
-                l.Style.Outline = _OutlinePen
-                l.MinVisible = _MinVisible
-                l.MaxVisible = _MaxVisible
-                _Map.Layers.Add(l)
-            End Using
+            ' The map keeps the layer and its data source, so neither is disposed here.
+            Dim l As VectorLayer = myLayer
+            l.Style.Fill = _FillBrush
+            l.Style.EnableOutline = True
+            l.Style.Outline = _OutlinePen
+            l.MinVisible = _MinVisible
+            l.MaxVisible = _MaxVisible
+            _Map.Layers.Add(l)
         Catch ex As Exception
             ' A failure while opening the PostGIS provider is reported to the user, and no layer
             ' is added.

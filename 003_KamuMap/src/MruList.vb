@@ -180,8 +180,9 @@ Public Class MruList
 
     ' Return the index of the indicated file in the collection.
     Private Function FileNameIndex(ByVal file_name As String, ByVal m_FileNames As Collection) As Integer
+        ' Names are matched without regard to letter case, as the collection's keys are.
         For i As Integer = 1 To m_FileNames.Count
-            If m_FileNames.Item(i).ToString = file_name Then Return i
+            If String.Equals(m_FileNames.Item(i).ToString, file_name, StringComparison.OrdinalIgnoreCase) Then Return i
         Next i
         ' Collection positions start at 1, so 0 can mean not found.
         Return 0    ' Not found.

@@ -36,6 +36,9 @@ Public Class FormTests
         Dim reopened As New ToolStripMenuItem("Dosya")
         Dim again As New MruList(reopened, Application, "MRU", 3)
         Assert.Equal({"", "&1 b.xml", "&2 c.xml"}, Names(reopened))
+        ' A name already listed in another letter case moves up in its new spelling.
+        again.Add(Application, "MRU", reopened, "C.xml", 3)
+        Assert.Equal({"", "&1 C.xml", "&2 b.xml"}, Names(reopened))
         DeleteSetting(Application)
     End Sub
 
