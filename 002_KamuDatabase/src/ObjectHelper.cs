@@ -37,7 +37,8 @@ namespace KamuDatabase
         /// Builds parcels from two result sets: owner rows (one per owner, with valuation columns)
         /// and expropriated-area rows. Both tables must be sorted so rows of the same parcel are
         /// adjacent, because grouping only compares each row's PARSEL.GLOBALID with the previous
-        /// one; a parcel whose rows are split apart becomes two entries.
+        /// one; a parcel whose owner rows are split apart becomes two entries, and one whose area
+        /// rows are split apart keeps only its last group of areas.
         /// </summary>
         internal List<Parsel> TamParselList(DataTable _ParselMalikDataTable, DataTable _KamuAlanDataTable)
         {
