@@ -110,6 +110,7 @@ namespace KamuDatabase
                     }
                     else
                     {
+                        ParselGlobalID = Kamu.ToGlobalIDString(reader["PARSEL.GLOBALID"]);
                         // A key change closes the collected group on its parcel. On the first
                         // area row KamuList is empty, so nothing is closed.
                         if (KamuList.Count > 0)
@@ -120,11 +121,10 @@ namespace KamuDatabase
                         }
                         // Each group's areas go to the parcel of the owner pass with the same key.
                         // A key that the owner table lacks has no parcel data, and is not listed.
-                        MyFirstParsel = MyList.Find(p => p.GlobalID == Kamu.ToGlobalIDString(reader["PARSEL.GLOBALID"])) ?? new Parsel();
+                        MyFirstParsel = MyList.Find(p => p.GlobalID == ParselGlobalID) ?? new Parsel();
                         MyKamulastirma = KamulastirmaOku(MyKamulastirma, reader);
                         KamuList.Add(MyKamulastirma);
                         MyKamulastirma = new Kamulastirma();
-                        ParselGlobalID = Kamu.ToGlobalIDString(reader["PARSEL.GLOBALID"]);
                     }
                 }
             }
