@@ -43,7 +43,7 @@ namespace KamuDatabase
         internal List<Parsel> TamParselList(DataTable _ParselMalikDataTable, DataTable _KamuAlanDataTable)
         {
             List<Parsel> MyList = new List<Parsel>();
-            Parsel MyFirstParsel = new Parsel();
+            Parsel MyParsel = new Parsel();
             Kisi MyKisi = new Kisi();
             List<Kisi> MalikList = new List<Kisi>();
             // Starts empty so the first row always takes the "new parcel" branch, which fills the
@@ -67,30 +67,30 @@ namespace KamuDatabase
                         // on the first row, when nothing has been collected yet.
                         if (MalikList.Count > 0)
                         {
-                            MyFirstParsel.Malikler = MalikList;
-                            MyList.Add(MyFirstParsel);
+                            MyParsel.Malikler = MalikList;
+                            MyList.Add(MyParsel);
                             MalikList = new List<Kisi>();
                             MyKisi = new Kisi();
-                            MyFirstParsel = new Parsel();
+                            MyParsel = new Parsel();
                         }
                         // The parcel and its valuation columns are read from the first row of each
                         // group only.
-                        MyFirstParsel = DegerlemeOku(MyFirstParsel, reader);
+                        MyParsel = DegerlemeOku(MyParsel, reader);
                         MyKisi = MalikOku(MyKisi, reader);
                         MalikList.Add(MyKisi);
                         MyKisi = new Kisi();
                         // The key is taken from the parsed parcel rather than the raw cell, so
                         // later comparisons use the same ToGlobalIDString form.
-                        ParselGlobalID = MyFirstParsel.GlobalID;
+                        ParselGlobalID = MyParsel.GlobalID;
                     }
                 }
             }
             // After the owner loop the last parcel gets its owners and is added too, so every
             // parcel of the owner table is in MyList before the area pass.
-            MyFirstParsel.Malikler = MalikList;
+            MyParsel.Malikler = MalikList;
             if (MalikList.Count > 0)
             {
-                MyList.Add(MyFirstParsel);
+                MyList.Add(MyParsel);
             }
 
             Kamulastirma MyKamulastirma = new Kamulastirma();
@@ -115,13 +115,13 @@ namespace KamuDatabase
                         // area row KamuList is empty, so nothing is closed.
                         if (KamuList.Count > 0)
                         {
-                            MyFirstParsel.Kamulastirilan = KamuList;
+                            MyParsel.Kamulastirilan = KamuList;
                             KamuList = new List<Kamulastirma>();
                             MyKamulastirma = new Kamulastirma();
                         }
                         // Each group's areas go to the parcel of the owner pass with the same key.
                         // A key that the owner table lacks has no parcel data, and is not listed.
-                        MyFirstParsel = MyList.Find(p => p.GlobalID == ParselGlobalID) ?? new Parsel();
+                        MyParsel = MyList.Find(p => p.GlobalID == ParselGlobalID) ?? new Parsel();
                         MyKamulastirma = KamulastirmaOku(MyKamulastirma, reader);
                         KamuList.Add(MyKamulastirma);
                         MyKamulastirma = new Kamulastirma();
@@ -130,7 +130,7 @@ namespace KamuDatabase
             }
             // The final group is attached here, because the loop closes a group only when the next
             // key differs.
-            MyFirstParsel.Kamulastirilan = KamuList;
+            MyParsel.Kamulastirilan = KamuList;
             return MyList;
         }
 
