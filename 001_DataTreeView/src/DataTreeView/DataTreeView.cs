@@ -54,7 +54,7 @@ namespace DataTreeView
             {
                 // The getter reads the inner tree's selection, so callers see what the embedded
                 // TreeView has selected.
-                return SelectedNode = treeView1.SelectedNode;
+                return treeView1.SelectedNode;
             }
             set => treeView1.SelectedNode = value;
         }
@@ -63,7 +63,7 @@ namespace DataTreeView
         {
             get
             {
-                return Nodes = treeView1.Nodes;
+                return treeView1.Nodes;
             }
             set => treeView1.SelectedNode = SelectedNode;
         }
@@ -74,11 +74,8 @@ namespace DataTreeView
         {
             // The forwarded args carry only the node and the label; a handler that cancels on
             // them cancels the edit.
-            _ = e.CancelEdit;
             // Label is null when the user leaves edit mode without changing the text.
-            string label = e.Label;
-
-            NodeLabelEditEventArgs evt = new NodeLabelEditEventArgs(e.Node, label);
+            NodeLabelEditEventArgs evt = new NodeLabelEditEventArgs(e.Node, e.Label);
             AfterLabelEdit?.Invoke(this, evt);
             e.CancelEdit = evt.CancelEdit;
         }
@@ -142,24 +139,15 @@ namespace DataTreeView
         public event KeyDownEventHandler KeyDown;
         private void TreeView1_KeyDown(object sender, KeyEventArgs e)
         {
-            // The key code is narrowed to 16 bits and raised again with its modifier keys.
-            short keyCode = (short)e.KeyCode;
-            KeyDown?.Invoke(this, new KeyEventArgs((Keys)keyCode | e.Modifiers));
+            // The key code is raised again with its modifier keys.
+            KeyDown?.Invoke(this, new KeyEventArgs(e.KeyData));
         }
 
         public delegate void MouseDownEventHandler(object Sender, MouseEventArgs e);
         public event MouseDownEventHandler MouseDown;
         private void TreeView1_MouseDown(object sender, MouseEventArgs e)
         {
-            MouseButtons button = e.Button;
-            // The modifier state is read but is not part of the raised arguments.
-            short shift = (short)ModifierKeys;
-            int x = e.X;
-            int y = e.Y;
-            int delta = e.Delta;
-            int clicks = e.Clicks;
-
-            var evt = new MouseEventArgs(button, clicks, x, y, delta);
+            var evt = new MouseEventArgs(e.Button, e.Clicks, e.X, e.Y, e.Delta);
             MouseDown?.Invoke(this, evt);
         }
 
@@ -167,14 +155,7 @@ namespace DataTreeView
         public event MouseUpEventHandler MouseUp;
         private void TreeView1_MouseUp(object sender, MouseEventArgs e)
         {
-            MouseButtons button = e.Button;
-            short shift = (short)ModifierKeys;
-            int x = e.X;
-            int y = e.Y;
-            int delta = e.Delta;
-            int clicks = e.Clicks;
-
-            MouseEventArgs evt = new MouseEventArgs(button, clicks, x, y, delta);
+            MouseEventArgs evt = new MouseEventArgs(e.Button, e.Clicks, e.X, e.Y, e.Delta);
             MouseUp?.Invoke(this, evt);
         }
 
@@ -182,16 +163,10 @@ namespace DataTreeView
         public event NodeMouseClickEventHandler NodeMouseClick;
         private void TreeView1_NodeMouseClick(object sender, TreeNodeMouseClickEventArgs e)
         {
-            TreeNode node = e.Node;
-            MouseButtons button = e.Button;
-            int x = e.X;
-            int y = e.Y;
-            int clicks = e.Clicks;
-
-            TreeNodeMouseClickEventArgs evt = new TreeNodeMouseClickEventArgs(node, button, clicks, x, y);
+            TreeNodeMouseClickEventArgs evt = new TreeNodeMouseClickEventArgs(e.Node, e.Button, e.Clicks, e.X, e.Y);
             // Selects the clicked node first, so handlers see it as SelectedNode even after a
             // right-click. WinForms does not do that by itself.
-            treeView1.SelectedNode = node;
+            treeView1.SelectedNode = e.Node;
             NodeMouseClick?.Invoke(this, evt);
         }
 
@@ -199,13 +174,7 @@ namespace DataTreeView
         public event NodeMouseDoubleClickEventHandler NodeMouseDoubleClick;
         private void TreeView1_NodeMouseDoubleClick(object sender, TreeNodeMouseClickEventArgs e)
         {
-            TreeNode node = e.Node;
-            MouseButtons button = e.Button;
-            int x = e.X;
-            int y = e.Y;
-            int clicks = e.Clicks;
-
-            TreeNodeMouseClickEventArgs evt = new TreeNodeMouseClickEventArgs(node, button, clicks, x, y);
+            TreeNodeMouseClickEventArgs evt = new TreeNodeMouseClickEventArgs(e.Node, e.Button, e.Clicks, e.X, e.Y);
             NodeMouseDoubleClick?.Invoke(this, evt);
         }
 
@@ -238,7 +207,6 @@ namespace DataTreeView
                 TreeNode ndProje = new TreeNode();
                 TreeNode ndIl = new TreeNode();
                 TreeNode ndIlce = new TreeNode();
-                TreeNode ndMahalle = new TreeNode();
 
                 string oldProjectGlobalID = string.Empty;
                 string oldIl = string.Empty;
@@ -350,9 +318,6 @@ namespace DataTreeView
                     this.ProjectName = this.treeView1.Nodes[0].Text;
                 }
                 this.treeView1.EndUpdate();
-                ndProje = null;
-                ndIl = null;
-                ndIlce = null;
             }
             catch (Exception ex)
             {
@@ -424,7 +389,7 @@ namespace DataTreeView
                             // or 6.
                             if (dBConvert.ToBoolean(drParsel["ISTIMLAK_DISI"]))
                             {
-                                ndvParsel = ndAda.Nodes.Add(globalID.ToString(System.Globalization.CultureInfo.InvariantCulture), parsel, 4, 4);
+                                ndvParsel = ndAda.Nodes.Add(globalID, parsel, 4, 4);
                                 ndvParsel.Tag = NodeType.Parsel.ToString();
                             }
                             else
@@ -433,32 +398,32 @@ namespace DataTreeView
                                 // other state uses the owner-type icon.
                                 if (dBConvert.ToInteger(drParsel["EDINIM_DURUMU"]) == 1)
                                 {
-                                    ndvParsel = ndAda.Nodes.Add(globalID.ToString(System.Globalization.CultureInfo.InvariantCulture), parsel, 5, 5);
+                                    ndvParsel = ndAda.Nodes.Add(globalID, parsel, 5, 5);
                                 }
                                 else if (dBConvert.ToInteger(drParsel["EDINIM_DURUMU"]) == 2)
                                 {
-                                    ndvParsel = ndAda.Nodes.Add(globalID.ToString(System.Globalization.CultureInfo.InvariantCulture), parsel, 6, 6);
+                                    ndvParsel = ndAda.Nodes.Add(globalID, parsel, 6, 6);
                                 }
                                 else
                                 {
                                     // Owner types 3, 6 and 10 share image 10, the devlet icon. Any
                                     // other type gets the plain parcel image 3.
-                                    int MALIK_TIPI = (dBConvert.ToInteger(drParsel["MALIK_TIPI"]));
-                                    if (MALIK_TIPI == 3)
+                                    int malikTipi = dBConvert.ToInteger(drParsel["MALIK_TIPI"]);
+                                    if (malikTipi == 3)
                                     {
-                                        ndvParsel = ndAda.Nodes.Add(globalID.ToString(System.Globalization.CultureInfo.InvariantCulture), parsel, 10, 10);
+                                        ndvParsel = ndAda.Nodes.Add(globalID, parsel, 10, 10);
                                     }
-                                    else if (MALIK_TIPI == 6)
+                                    else if (malikTipi == 6)
                                     {
-                                        ndvParsel = ndAda.Nodes.Add(globalID.ToString(System.Globalization.CultureInfo.InvariantCulture), parsel, 10, 10);
+                                        ndvParsel = ndAda.Nodes.Add(globalID, parsel, 10, 10);
                                     }
-                                    else if (MALIK_TIPI == 10)
+                                    else if (malikTipi == 10)
                                     {
-                                        ndvParsel = ndAda.Nodes.Add(globalID.ToString(System.Globalization.CultureInfo.InvariantCulture), parsel, 10, 10);
+                                        ndvParsel = ndAda.Nodes.Add(globalID, parsel, 10, 10);
                                     }
                                     else
                                     {
-                                        ndvParsel = ndAda.Nodes.Add(globalID.ToString(System.Globalization.CultureInfo.InvariantCulture), parsel, 3, 3);
+                                        ndvParsel = ndAda.Nodes.Add(globalID, parsel, 3, 3);
                                     }
                                 }
                                 // The Tag is set here for every node built in this else branch.
@@ -500,8 +465,8 @@ namespace DataTreeView
                                 string kisiGlobalID = dBConvert.ToGlobalIDString(drMalik["KISI_GLOBALID"]);
                                 // A row whose first and last names are both empty is left out of
                                 // the tree.
-                                string Name = (dBConvert.ToString(drMalik["ADI"]) + " " + dBConvert.ToString(drMalik["SOYADI"])).Trim();
-                                if (!string.IsNullOrEmpty(Name))
+                                string name = (dBConvert.ToString(drMalik["ADI"]) + " " + dBConvert.ToString(drMalik["SOYADI"])).Trim();
+                                if (!string.IsNullOrEmpty(name))
                                 {
                                     int imageIndex;
                                     // An empty status shows image 8. A status starting with "Ö" in
@@ -523,7 +488,7 @@ namespace DataTreeView
                                     TreeNode node = new TreeNode()
                                     {
                                         Name = kisiGlobalID + "/" + hisseGlobalID,
-                                        Text = Name,
+                                        Text = name,
                                         ImageIndex = imageIndex,
                                         SelectedImageIndex = imageIndex,
                                         Tag = NodeType.Malik.ToString()
