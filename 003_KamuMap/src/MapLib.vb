@@ -114,7 +114,7 @@ Public Class MapLib
         Dakika = Int(Saniye / 60)
         Saniye -= Dakika * 60
 
-        Return Derece.ToString + "° " + Dakika.ToString("00") + "'" + Saniye.ToString("00.0000") + """".ToString
+        Return Derece.ToString + "° " + Dakika.ToString("00") + "'" + Saniye.ToString("00.0000") + """"
     End Function
     ''' <summary>
     ''' Builds the spherical Mercator system used for display. Every call returns a new instance,
@@ -154,13 +154,13 @@ Public Class MapLib
         Dim oFactory As New ProjNet.CoordinateSystems.CoordinateSystemFactory
 
         ' Create ellipsoid 
-        Dim oEllipse As ProjNet.CoordinateSystems.Ellipsoid = CType(oFactory.CreateFlattenedSphere("WGS 84", 6378137, 298.257223563, ProjNet.CoordinateSystems.LinearUnit.Metre), ProjNet.CoordinateSystems.Ellipsoid)
+        Dim oEllipse As ProjNet.CoordinateSystems.Ellipsoid = oFactory.CreateFlattenedSphere("WGS 84", 6378137, 298.257223563, ProjNet.CoordinateSystems.LinearUnit.Metre)
 
         ' Create datum
-        Dim oDatum As ProjNet.CoordinateSystems.HorizontalDatum = CType(oFactory.CreateHorizontalDatum("WGS_1984", GeoAPI.CoordinateSystems.DatumType.HD_Geocentric, oEllipse, Nothing), ProjNet.CoordinateSystems.HorizontalDatum)
+        Dim oDatum As ProjNet.CoordinateSystems.HorizontalDatum = oFactory.CreateHorizontalDatum("WGS_1984", GeoAPI.CoordinateSystems.DatumType.HD_Geocentric, oEllipse, Nothing)
 
         ' Create geographic coordinate system (CS)
-        Dim oGeogCS As ProjNet.CoordinateSystems.GeographicCoordinateSystem = CType(oFactory.CreateGeographicCoordinateSystem("WGS 84", ProjNet.CoordinateSystems.AngularUnit.Degrees, oDatum, ProjNet.CoordinateSystems.PrimeMeridian.Greenwich, New GeoAPI.CoordinateSystems.AxisInfo("Lon", GeoAPI.CoordinateSystems.AxisOrientationEnum.East), New GeoAPI.CoordinateSystems.AxisInfo("Lat", GeoAPI.CoordinateSystems.AxisOrientationEnum.North)), ProjNet.CoordinateSystems.GeographicCoordinateSystem)
+        Dim oGeogCS As ProjNet.CoordinateSystems.GeographicCoordinateSystem = oFactory.CreateGeographicCoordinateSystem("WGS 84", ProjNet.CoordinateSystems.AngularUnit.Degrees, oDatum, ProjNet.CoordinateSystems.PrimeMeridian.Greenwich, New GeoAPI.CoordinateSystems.AxisInfo("Lon", GeoAPI.CoordinateSystems.AxisOrientationEnum.East), New GeoAPI.CoordinateSystems.AxisInfo("Lat", GeoAPI.CoordinateSystems.AxisOrientationEnum.North))
 
         'Create projection
         Dim oParams As New List(Of GeoAPI.CoordinateSystems.ProjectionParameter)()
@@ -175,7 +175,7 @@ Public Class MapLib
         Dim oProjection As GeoAPI.CoordinateSystems.IProjection = oFactory.CreateProjection("Transverse Mercator", "Transverse_Mercator", oParams)
 
         ' Create projection coordinate system
-        Dim oUTM As ProjNet.CoordinateSystems.ProjectedCoordinateSystem = CType(oFactory.CreateProjectedCoordinateSystem("WGS 84 / UTM zone " + utmZone.ToString() + "N", CType(oGeogCS, GeoAPI.CoordinateSystems.GeographicCoordinateSystem), oProjection, ProjNet.CoordinateSystems.LinearUnit.Metre, New GeoAPI.CoordinateSystems.AxisInfo("East", GeoAPI.CoordinateSystems.AxisOrientationEnum.East), New GeoAPI.CoordinateSystems.AxisInfo("North", GeoAPI.CoordinateSystems.AxisOrientationEnum.North)), ProjNet.CoordinateSystems.ProjectedCoordinateSystem)
+        Dim oUTM As ProjNet.CoordinateSystems.ProjectedCoordinateSystem = oFactory.CreateProjectedCoordinateSystem("WGS 84 / UTM zone " + utmZone.ToString() + "N", oGeogCS, oProjection, ProjNet.CoordinateSystems.LinearUnit.Metre, New GeoAPI.CoordinateSystems.AxisInfo("East", GeoAPI.CoordinateSystems.AxisOrientationEnum.East), New GeoAPI.CoordinateSystems.AxisInfo("North", GeoAPI.CoordinateSystems.AxisOrientationEnum.North))
 
         Return oUTM
     End Function
@@ -256,13 +256,12 @@ Public Class MapLib
             myLayer.ReverseCoordinateTransformation = _CoordinateTransformationFactory.CreateFromCoordinateSystems(GetEPSG900913(_CoordinateSystemFactory), ProjNet.CoordinateSystems.GeographicCoordinateSystem.WGS84)
 
             ' The map keeps the layer and its data source, so neither is disposed here.
-            Dim l As VectorLayer = myLayer
-            l.Style.Fill = _FillBrush
-            l.Style.EnableOutline = True
-            l.Style.Outline = _OutlinePen
-            l.MinVisible = _MinVisible
-            l.MaxVisible = _MaxVisible
-            _Map.Layers.Add(l)
+            myLayer.Style.Fill = _FillBrush
+            myLayer.Style.EnableOutline = True
+            myLayer.Style.Outline = _OutlinePen
+            myLayer.MinVisible = _MinVisible
+            myLayer.MaxVisible = _MaxVisible
+            _Map.Layers.Add(myLayer)
         Catch ex As Exception
             ' A failure while opening the PostGIS provider is reported to the user, and no layer
             ' is added.
@@ -544,7 +543,6 @@ Public Class MapLib
                 End Select
 
                 _TreeNode.Nodes.Add(ChildNode)
-                ChildNode = Nothing
             Next
         End If
         Return _TreeNode
