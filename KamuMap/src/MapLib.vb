@@ -10,8 +10,6 @@ Imports SharpMap.Data
 Imports SharpMap.Data.Providers
 Imports SharpMap.Styles
 Imports SharpMap.Rendering.Thematics
-' GeoAPI's coordinate-system types are served by ProjNET 2 under ProjNet.CoordinateSystems.
-Imports GeoAPI = ProjNet
 Imports ProjNet
 Imports ProjNet.CoordinateSystems
 Imports ProjNet.CoordinateSystems.Transformations
@@ -120,30 +118,30 @@ Public Class MapLib
     ''' Builds the spherical Mercator system used for display. Every call returns a new instance,
     ''' and each layer calls it twice.
     ''' </summary>
-    Public Function GetEPSG900913(csFact As ProjNet.CoordinateSystems.CoordinateSystemFactory) As GeoAPI.CoordinateSystems.ProjectedCoordinateSystem
-        Dim parameters As New List(Of GeoAPI.CoordinateSystems.ProjectionParameter)
-        parameters.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("semi_major", 6378137))
+    Public Function GetEPSG900913(csFact As ProjNet.CoordinateSystems.CoordinateSystemFactory) As ProjNet.CoordinateSystems.ProjectedCoordinateSystem
+        Dim parameters As New List(Of ProjNet.CoordinateSystems.ProjectionParameter)
+        parameters.Add(New ProjNet.CoordinateSystems.ProjectionParameter("semi_major", 6378137))
         ' Semi-minor equals semi-major, so the projection treats the earth as a sphere of radius
         ' 6378137 m, as the web tile services use.
-        parameters.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("semi_minor", 6378137))
-        parameters.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("latitude_of_origin", 0))
-        parameters.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("central_meridian", 0))
-        parameters.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("scale_factor", 1))
-        parameters.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("false_easting", 0))
-        parameters.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("false_northing", 0))
+        parameters.Add(New ProjNet.CoordinateSystems.ProjectionParameter("semi_minor", 6378137))
+        parameters.Add(New ProjNet.CoordinateSystems.ProjectionParameter("latitude_of_origin", 0))
+        parameters.Add(New ProjNet.CoordinateSystems.ProjectionParameter("central_meridian", 0))
+        parameters.Add(New ProjNet.CoordinateSystems.ProjectionParameter("scale_factor", 1))
+        parameters.Add(New ProjNet.CoordinateSystems.ProjectionParameter("false_easting", 0))
+        parameters.Add(New ProjNet.CoordinateSystems.ProjectionParameter("false_northing", 0))
 
-        Dim mercProj As GeoAPI.CoordinateSystems.IProjection = csFact.CreateProjection("Google Mercator", "mercator_1sp", parameters)
+        Dim mercProj As ProjNet.CoordinateSystems.IProjection = csFact.CreateProjection("Google Mercator", "mercator_1sp", parameters)
 
-        Dim geoCs As GeoAPI.CoordinateSystems.GeographicCoordinateSystem = csFact.CreateGeographicCoordinateSystem("WGS 84",
+        Dim geoCs As ProjNet.CoordinateSystems.GeographicCoordinateSystem = csFact.CreateGeographicCoordinateSystem("WGS 84",
                                                                                                                     ProjNet.CoordinateSystems.AngularUnit.Degrees,
                                                                                                                     ProjNet.CoordinateSystems.HorizontalDatum.WGS84,
                                                                                                                     ProjNet.CoordinateSystems.PrimeMeridian.Greenwich,
-                                                                                                                    New GeoAPI.CoordinateSystems.AxisInfo("north", GeoAPI.CoordinateSystems.AxisOrientationEnum.North),
-                                                                                                                    New GeoAPI.CoordinateSystems.AxisInfo("east", GeoAPI.CoordinateSystems.AxisOrientationEnum.East))
-        Dim projectedCs As GeoAPI.CoordinateSystems.ProjectedCoordinateSystem = csFact.CreateProjectedCoordinateSystem("Google Mercator",
+                                                                                                                    New ProjNet.CoordinateSystems.AxisInfo("north", ProjNet.CoordinateSystems.AxisOrientationEnum.North),
+                                                                                                                    New ProjNet.CoordinateSystems.AxisInfo("east", ProjNet.CoordinateSystems.AxisOrientationEnum.East))
+        Dim projectedCs As ProjNet.CoordinateSystems.ProjectedCoordinateSystem = csFact.CreateProjectedCoordinateSystem("Google Mercator",
                                                                                                                         geoCs, mercProj, ProjNet.CoordinateSystems.LinearUnit.Metre,
-                                                                                                                        New GeoAPI.CoordinateSystems.AxisInfo("East", GeoAPI.CoordinateSystems.AxisOrientationEnum.East),
-                                                                                                                        New GeoAPI.CoordinateSystems.AxisInfo("North", GeoAPI.CoordinateSystems.AxisOrientationEnum.North))
+                                                                                                                        New ProjNet.CoordinateSystems.AxisInfo("East", ProjNet.CoordinateSystems.AxisOrientationEnum.East),
+                                                                                                                        New ProjNet.CoordinateSystems.AxisInfo("North", ProjNet.CoordinateSystems.AxisOrientationEnum.North))
         Return projectedCs
     End Function
     Public Function CreateUtmProjection(ByVal utmZone As Integer) As ProjNet.CoordinateSystems.ProjectedCoordinateSystem
@@ -157,25 +155,25 @@ Public Class MapLib
         Dim oEllipse As ProjNet.CoordinateSystems.Ellipsoid = oFactory.CreateFlattenedSphere("WGS 84", 6378137, 298.257223563, ProjNet.CoordinateSystems.LinearUnit.Metre)
 
         ' Create datum
-        Dim oDatum As ProjNet.CoordinateSystems.HorizontalDatum = oFactory.CreateHorizontalDatum("WGS_1984", GeoAPI.CoordinateSystems.DatumType.HD_Geocentric, oEllipse, Nothing)
+        Dim oDatum As ProjNet.CoordinateSystems.HorizontalDatum = oFactory.CreateHorizontalDatum("WGS_1984", ProjNet.CoordinateSystems.DatumType.HD_Geocentric, oEllipse, Nothing)
 
         ' Create geographic coordinate system (CS)
-        Dim oGeogCS As ProjNet.CoordinateSystems.GeographicCoordinateSystem = oFactory.CreateGeographicCoordinateSystem("WGS 84", ProjNet.CoordinateSystems.AngularUnit.Degrees, oDatum, ProjNet.CoordinateSystems.PrimeMeridian.Greenwich, New GeoAPI.CoordinateSystems.AxisInfo("Lon", GeoAPI.CoordinateSystems.AxisOrientationEnum.East), New GeoAPI.CoordinateSystems.AxisInfo("Lat", GeoAPI.CoordinateSystems.AxisOrientationEnum.North))
+        Dim oGeogCS As ProjNet.CoordinateSystems.GeographicCoordinateSystem = oFactory.CreateGeographicCoordinateSystem("WGS 84", ProjNet.CoordinateSystems.AngularUnit.Degrees, oDatum, ProjNet.CoordinateSystems.PrimeMeridian.Greenwich, New ProjNet.CoordinateSystems.AxisInfo("Lon", ProjNet.CoordinateSystems.AxisOrientationEnum.East), New ProjNet.CoordinateSystems.AxisInfo("Lat", ProjNet.CoordinateSystems.AxisOrientationEnum.North))
 
         'Create projection
-        Dim oParams As New List(Of GeoAPI.CoordinateSystems.ProjectionParameter)()
-        oParams.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("latitude_of_origin", 0))
+        Dim oParams As New List(Of ProjNet.CoordinateSystems.ProjectionParameter)()
+        oParams.Add(New ProjNet.CoordinateSystems.ProjectionParameter("latitude_of_origin", 0))
         ' The central meridian is the middle of a 6 degree zone. For example, zone 35 gives -183 +
         ' 210 = 27 and zone 1 gives -177. False northing 0 and the "N" suffix make this a northern
         ' hemisphere system only.
-        oParams.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("central_meridian", -183 + (6 * utmZone))) 'Correct algo for any zone.
-        oParams.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("scale_factor", 0.9996))
-        oParams.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("false_easting", 500000))
-        oParams.Add(New GeoAPI.CoordinateSystems.ProjectionParameter("false_northing", 0))
-        Dim oProjection As GeoAPI.CoordinateSystems.IProjection = oFactory.CreateProjection("Transverse Mercator", "Transverse_Mercator", oParams)
+        oParams.Add(New ProjNet.CoordinateSystems.ProjectionParameter("central_meridian", -183 + (6 * utmZone))) 'Correct algo for any zone.
+        oParams.Add(New ProjNet.CoordinateSystems.ProjectionParameter("scale_factor", 0.9996))
+        oParams.Add(New ProjNet.CoordinateSystems.ProjectionParameter("false_easting", 500000))
+        oParams.Add(New ProjNet.CoordinateSystems.ProjectionParameter("false_northing", 0))
+        Dim oProjection As ProjNet.CoordinateSystems.IProjection = oFactory.CreateProjection("Transverse Mercator", "Transverse_Mercator", oParams)
 
         ' Create projection coordinate system
-        Dim oUTM As ProjNet.CoordinateSystems.ProjectedCoordinateSystem = oFactory.CreateProjectedCoordinateSystem("WGS 84 / UTM zone " + utmZone.ToString() + "N", oGeogCS, oProjection, ProjNet.CoordinateSystems.LinearUnit.Metre, New GeoAPI.CoordinateSystems.AxisInfo("East", GeoAPI.CoordinateSystems.AxisOrientationEnum.East), New GeoAPI.CoordinateSystems.AxisInfo("North", GeoAPI.CoordinateSystems.AxisOrientationEnum.North))
+        Dim oUTM As ProjNet.CoordinateSystems.ProjectedCoordinateSystem = oFactory.CreateProjectedCoordinateSystem("WGS 84 / UTM zone " + utmZone.ToString() + "N", oGeogCS, oProjection, ProjNet.CoordinateSystems.LinearUnit.Metre, New ProjNet.CoordinateSystems.AxisInfo("East", ProjNet.CoordinateSystems.AxisOrientationEnum.East), New ProjNet.CoordinateSystems.AxisInfo("North", ProjNet.CoordinateSystems.AxisOrientationEnum.North))
 
         Return oUTM
     End Function
