@@ -400,7 +400,7 @@ namespace Kamu
             }
             #endregion
 
-            #region ENUMARATORS
+            #region ENUMERATORS
             /// <summary>
             /// This enum is nested in Authorization. The UserGroup named elsewhere in this file,
             /// including the type of User.Group, is the separate class Object.UserGroup, not this
@@ -733,7 +733,7 @@ namespace Kamu
             }
             #endregion
 
-            #region FUNCTIONS'
+            #region FUNCTIONS
             /// <summary>
             /// Matches a person in three steps. A shared nonzero ID matches first, then a shared
             /// nonzero identity number, and then, unless SadeceTC is set, the same first name,
